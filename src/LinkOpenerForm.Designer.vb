@@ -25,7 +25,6 @@ Partial Class LinkOpenerForm
 		Me.ClientSize = New System.Drawing.Size(292, 266)
 		Me.ShowInTaskbar = False
 		Me.ControlBox = False
-		Me.WindowState = System.Windows.Forms.FormWindowState.Minimized
 
 	End Sub
 

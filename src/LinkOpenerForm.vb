@@ -16,7 +16,7 @@ Public Class LinkOpenerForm
 	End Sub 'New
 
 	Public UrlPattern As New Regex("(http|ftp|https):\/\/[\w]+(.[\w]+)([\w\-\.,@?^=%&:/~\+#]*[\w\-\@?^=%&/~\+#])?", RegexOptions.IgnoreCase)
-	Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+	Private Sub LinkOpenerForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim comLineArgs As String() = System.Environment.GetCommandLineArgs()
         If comLineArgs.Length > 1 Then
             ' Only the first address in the argument is used; no match gives an empty string and

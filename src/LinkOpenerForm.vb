@@ -29,11 +29,9 @@ Public Class LinkOpenerForm
                 If Not (myCodeLibRegKey Is Nothing) Then
                     With myCodeLibRegKey
                         If .GetValue("CodeBase", "").ToString.Trim.StartsWith("file:///") = False Then
-                            Dim myCodeLibRegKeyValue As String = myCodeLibRegKey.GetValue("CodeBase", "").ToString.Trim
-                            mylibpath = Path.GetDirectoryName(myCodeLibRegKeyValue)
+                            mylibpath = Path.GetDirectoryName(.GetValue("CodeBase", "").ToString.Trim)
                         Else
-                            Dim myCodeLibRegKeyValueArg As Object = myCodeLibRegKey.GetValue("CodeBase", "")
-                            mylibpath = Path.GetDirectoryName(myCodeLibRegKeyValueArg.ToString.Trim.Substring(8))
+                            mylibpath = Path.GetDirectoryName(.GetValue("CodeBase", "").ToString.Trim.Substring(8))
                         End If
                     End With
                     myCodeLibRegKey.Close()
@@ -43,8 +41,7 @@ Public Class LinkOpenerForm
                     If Not mylibpath.EndsWith("\") Then mylibpath += "\"
                 End If
 
-                Dim codelibfolder As String = mylibpath
-                If codelibfolder <> "" Then
+                If mylibpath <> "" Then
                     Dim myprocess As New Process()
                     With myprocess
                         .EnableRaisingEvents = False
